@@ -1,0 +1,11 @@
+Imports System
+
+Namespace A
+   Class AssemblyInfoAttribute
+      Inherits Attribute
+      Sub New(ByVal str As String)
+
+      End Sub
+   End Class
+
+End Namespace

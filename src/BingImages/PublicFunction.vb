@@ -1,0 +1,58 @@
+Namespace BingImages
+Module PublicFunction
+
+    Public defaultWatermarkFont As Font = New Font("Segoe UI", 10, FontStyle.Regular, GraphicsUnit.Point)
+
+    Public Function GetFontByString(ByVal sFont As String) As Font
+        ' Returns the shared default instance itself, not a copy.
+        Dim pdffont As Font = defaultWatermarkFont
+        Try
+            If sFont <> "" Then
+                Dim strName As String = ""
+                Dim strSize As Single
+                Dim strStyle As FontStyle = FontStyle.Regular
+                Dim strUnit As GraphicsUnit = GraphicsUnit.Point
+                Dim bGdiVerticalFont As Byte
+                Dim bGdiPlusVerticalFont As Boolean
+
+                ' Drops the first and last character of the stored text. A one-character string
+                ' throws here and falls through to the default font.
+                sFont = sFont.Substring(1, sFont.Length - 2)
+                sFont = Replace(sFont, vbNullChar, vbNullString, 1, -1, vbBinaryCompare)
+
+                Dim Numbers() As String
+                Dim astrFont() As String = Split(sFont, vbCrLf)
+                Dim Hilfsvariable As String
+                For Each Hilfsvariable In astrFont
+
+                    Numbers = Split(Trim(Hilfsvariable), "=")
+                    ' Lines without "=" are skipped. Only the text between the first and second
+                    ' "=" is used as the value.
+                    If Numbers.GetUpperBound(0) > 0 Then
+                        If Numbers(0) = "name" Then
+                            strName = Numbers(1)
+                        ElseIf Numbers(0) = "size" Then
+                            ' These conversions throw on unreadable values, which returns the
+                            ' default font.
+                            strSize = Numbers(1)
+                        ElseIf Numbers(0) = "unit" Then
+                            strUnit = Numbers(1)
+                        ElseIf Numbers(0) = "gdiverticalfont" Then
+                            bGdiVerticalFont = Numbers(1)
+                        ElseIf Numbers(0) = "gdipverticalfont" Then
+                            bGdiPlusVerticalFont = Numbers(1)
+                        End If
+                    End If
+
+                Next
+
+                pdffont = New Font(strName, strSize, strStyle, strUnit, bGdiVerticalFont, bGdiPlusVerticalFont)
+
+            End If
+        Catch ex As Exception
+        End Try
+        Return pdffont
+    End Function
+
+End Module
+End Namespace
