@@ -10,8 +10,8 @@ Namespace BingImages
     ''' </summary>
     Public Class BingImages
         Public savedFilePath As String
-        Const bingURL As String = "https://www.bing.com"
-        Const downloadURL As String = "https://www.bing.com/HPImageArchive.aspx?format=xml&idx=0&n=1"
+        Private ReadOnly bingURL As String = My.Settings.BingURL
+        Private ReadOnly downloadURL As String = bingURL & "/HPImageArchive.aspx?format=xml&idx=0&n=1"
         Private imgFolder As String
         Private imgResolution As String
         Private removeWatermark As Boolean
@@ -73,7 +73,7 @@ Namespace BingImages
                     imgSaveName = imgSaveName.Replace(tempChar, "_")
                 End If
             Next
-            savedFilePath = imgFolder & "\" & imgSaveName
+            savedFilePath = Path.Combine(imgFolder, imgSaveName)
             ' savedFilePath is set even when the download is skipped.
             If File.Exists(savedFilePath) AndAlso Not blnOffsetChanged Then
                 Exit Sub
@@ -87,25 +87,25 @@ Namespace BingImages
                         Dim highlightBrush As SolidBrush = New SolidBrush(Color.White)
                         ' Falls back to defaultWatermarkFont when the stored string is empty or
                         ' cannot be parsed.
-                        Dim MyWatermarkFont As Font = GetFontByString(Module_Config.MyClsRegConfig.WatermarkFont)
+                        Dim MyWatermarkFont As Font = GetFontByString(RegConfig.WatermarkFont)
                         Dim tf As New RectangleF
                         tf.Size = TextRenderer.MeasureText(ImgDesc, MyWatermarkFont)
                         Dim startPoint As New PointF
                         ' The offsets are added in every corner, so negative values move the text
                         ' inward from the right or bottom edge. A position matching no corner
                         ' leaves the text at (0,0) with no offset.
-                        If Module_Config.MyClsRegConfig.WatermarkPosition = Wallpaper.WatermarkPosition.bottomrightcorner.ToString() Then
+                        If RegConfig.WatermarkPosition = Watermark.WatermarkPosition.BottomRight.ToString() Then
                             ' For example, a width of 1920 with text 300 wide and offset -10 gives
                             ' X = 1610.
                             startPoint.X = bitmap.Width - tf.Width + watermarkOffsetX
                             startPoint.Y = bitmap.Height - tf.Height + watermarkOffsetY
-                        ElseIf Module_Config.MyClsRegConfig.WatermarkPosition = Wallpaper.WatermarkPosition.toprightcorner.ToString() Then
+                        ElseIf RegConfig.WatermarkPosition = Watermark.WatermarkPosition.TopRight.ToString() Then
                             startPoint.X = bitmap.Width - tf.Width + watermarkOffsetX
                             startPoint.Y = watermarkOffsetY
-                        ElseIf Module_Config.MyClsRegConfig.WatermarkPosition = Wallpaper.WatermarkPosition.bottomleftcorner.ToString() Then
+                        ElseIf RegConfig.WatermarkPosition = Watermark.WatermarkPosition.BottomLeft.ToString() Then
                             startPoint.X = watermarkOffsetX
                             startPoint.Y = bitmap.Height - tf.Height + watermarkOffsetY
-                        ElseIf Module_Config.MyClsRegConfig.WatermarkPosition = Wallpaper.WatermarkPosition.topleftcorner.ToString() Then
+                        ElseIf RegConfig.WatermarkPosition = Watermark.WatermarkPosition.TopLeft.ToString() Then
                             startPoint.X = watermarkOffsetX
                             startPoint.Y = watermarkOffsetY
                         End If

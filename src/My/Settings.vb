@@ -50,6 +50,18 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        '''<summary>
+        '''  The image archive server's base address.
+        '''</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://www.bing.com")>  _
+        Public ReadOnly Property BingURL() As String
+            Get
+                Return CType(Me("BingURL"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
