@@ -78,8 +78,8 @@ Namespace BingImages
             If File.Exists(savedFilePath) AndAlso Not blnOffsetChanged Then
                 Exit Sub
             Else
-                Dim bitmap As Bitmap = Image.FromStream(WebRequest.Create(imgURL).
-                        GetResponse().GetResponseStream())
+                Dim response As WebResponse = WebRequest.Create(imgURL).GetResponse()
+                Dim bitmap As Bitmap = Image.FromStream(response.GetResponseStream())
                 If Not removeWatermark Then
                     Try
                         ''添加图片水印
@@ -130,6 +130,9 @@ Namespace BingImages
                         ' Returns to (x,y) for the white text on top of the outline.
                         tf.Offset(0, -1)
                         g.DrawString(ImgDesc, MyWatermarkFont, highlightBrush, tf)
+                        g.Dispose()
+                        highlightBrush.Dispose()
+                        shadowBrush.Dispose()
 
                     Catch ex As Exception
 
@@ -146,6 +149,8 @@ Namespace BingImages
                 End Try
 
                 bitmap.Save(savedFilePath)
+                bitmap.Dispose()
+                response.Close()
             End If
         End Sub
 

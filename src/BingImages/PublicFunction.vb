@@ -35,6 +35,8 @@ Module PublicFunction
                             ' These conversions throw on unreadable values, which returns the
                             ' default font.
                             strSize = Numbers(1)
+                        ElseIf Numbers(0) = "style" Then
+                            strStyle = Numbers(1)
                         ElseIf Numbers(0) = "unit" Then
                             strUnit = Numbers(1)
                         ElseIf Numbers(0) = "gdiverticalfont" Then

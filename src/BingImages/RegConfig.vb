@@ -88,6 +88,7 @@ Public Class RegConfig
         ' still creates the key.
         LockScreenChangerBackgroundRegistry.SetValue(ImageFile, "")
       Next
+      LockScreenChangerBackgroundRegistry.Close()
     End If
   End Sub
 
