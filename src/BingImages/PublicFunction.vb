@@ -5,7 +5,7 @@ Module PublicFunction
 
     Public Function GetFontByString(ByVal sFont As String) As Font
         ' Returns the shared default instance itself, not a copy.
-        Dim pdffont As Font = defaultWatermarkFont
+        Dim rtFont As Font = defaultWatermarkFont
         Try
             If sFont <> "" Then
                 Dim strName As String = ""
@@ -20,40 +20,40 @@ Module PublicFunction
                 sFont = sFont.Substring(1, sFont.Length - 2)
                 sFont = Replace(sFont, vbNullChar, vbNullString, 1, -1, vbBinaryCompare)
 
-                Dim Numbers() As String
+                Dim astrKeyValue() As String
                 Dim astrFont() As String = Split(sFont, vbCrLf)
-                Dim Hilfsvariable As String
-                For Each Hilfsvariable In astrFont
+                Dim strLine As String
+                For Each strLine In astrFont
 
-                    Numbers = Split(Trim(Hilfsvariable), "=")
+                    astrKeyValue = Split(Trim(strLine), "=")
                     ' Lines without "=" are skipped. Only the text between the first and second
                     ' "=" is used as the value.
-                    If Numbers.GetUpperBound(0) > 0 Then
-                        If Numbers(0) = "name" Then
-                            strName = Numbers(1)
-                        ElseIf Numbers(0) = "size" Then
+                    If astrKeyValue.GetUpperBound(0) > 0 Then
+                        If astrKeyValue(0) = "name" Then
+                            strName = astrKeyValue(1)
+                        ElseIf astrKeyValue(0) = "size" Then
                             ' These conversions throw on unreadable values, which returns the
                             ' default font.
-                            strSize = Numbers(1)
-                        ElseIf Numbers(0) = "style" Then
-                            strStyle = Numbers(1)
-                        ElseIf Numbers(0) = "unit" Then
-                            strUnit = Numbers(1)
-                        ElseIf Numbers(0) = "gdiverticalfont" Then
-                            bGdiVerticalFont = Numbers(1)
-                        ElseIf Numbers(0) = "gdipverticalfont" Then
-                            bGdiPlusVerticalFont = Numbers(1)
+                            strSize = astrKeyValue(1)
+                        ElseIf astrKeyValue(0) = "style" Then
+                            strStyle = astrKeyValue(1)
+                        ElseIf astrKeyValue(0) = "unit" Then
+                            strUnit = astrKeyValue(1)
+                        ElseIf astrKeyValue(0) = "gdiverticalfont" Then
+                            bGdiVerticalFont = astrKeyValue(1)
+                        ElseIf astrKeyValue(0) = "gdipverticalfont" Then
+                            bGdiPlusVerticalFont = astrKeyValue(1)
                         End If
                     End If
 
                 Next
 
-                pdffont = New Font(strName, strSize, strStyle, strUnit, bGdiVerticalFont, bGdiPlusVerticalFont)
+                rtFont = New Font(strName, strSize, strStyle, strUnit, bGdiVerticalFont, bGdiPlusVerticalFont)
 
             End If
         Catch ex As Exception
         End Try
-        Return pdffont
+        Return rtFont
     End Function
 
 End Module
